@@ -10,6 +10,7 @@ Namespace ASP
     ''' </summary>
     Public Class collection_refundrequestapproval_aspx
         Inherits Global.Collection_RefundRequestApproval
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These fields are Shared, so the resource read and the dependency list are built once, by
@@ -991,7 +992,7 @@ Namespace ASP
             Me.UpdatePanel1 = ctrl
             ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControl__control3))
             ctrl.ID = "UpdatePanel1"
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "height: 100%; width: 100%;")
+            TryCast(CObj(ctrl), IAttributeAccessor)?.SetAttribute("style", "height: 100%; width: 100%;")
             Me.__BuildControl__control44(ctrl.Triggers)
             Return ctrl
         End Function
