@@ -264,7 +264,7 @@ Public Partial Class Collection_RefundRequestApproval
                     End If
                 Else
                     If (CType(Me.grRefundRequisition.Rows(i).Cells(9).FindControl("cmbApproval"), DropDownList).Enabled = True) Then
-                        If Not CType(Me.grRefundRequisition.Rows(i).Cells(9).FindControl("cmbApproval"), DropDownList).Text = "--Select--" Then
+                        If Not CType(Me.grRefundRequisition.Rows(i).Cells(9).FindControl("cmbApproval"), DropDownList).Text = "0" Then
                             Dim hirrcslno1 As HiddenField = CType(Me.grRefundRequisition.Rows(i).Cells(9).FindControl("hirrcslno"), HiddenField)
                             Dim hidptno1 As HiddenField = CType(Me.grRefundRequisition.Rows(i).Cells(9).FindControl("hidptno"), HiddenField)
                             SavedRecCount += 1
