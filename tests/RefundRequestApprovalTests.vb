@@ -4,7 +4,7 @@
 Public Class RefundRequestApprovalTests
     Const Page As String = "/Collection/RefundRequestApproval.aspx"
     Private ReadOnly Today As String = DateTime.Today.ToString("dd/MM/yyyy")
-    Private ReadOnly S As New Scenario
+    Private ReadOnly S As New Scenario(autoApprove:="Y")
 
     Private Function SignedIn(ByVal user As String, Optional ByVal path As String = Page) As Browser
         Dim b = New Browser().SignIn(user, S.Hospital)
@@ -26,6 +26,7 @@ Public Class RefundRequestApprovalTests
         Assert.Equal(Today, b.Fields()("txtFrom"))
         Assert.Equal(Today, b.Fields()("txtTo"))
         Assert.Equal(Db.Value("SELECT MH_DECIMAL FROM HOSPITAL ORDER BY MH_CODE LIMIT 1").ToString, b.Fields()("hidDecimalCount"))
+        Assert.Equal("Y", b.Fields()("hfAutoApprove"))
         Assert.Contains("$('#BtnShow').click();", b.Html)
 
         Assert.Equal({"ADV"}, SignedIn(S.User("ALLOW_REFREQAPPR_ADV")).List("ddlTrans").Item2)
@@ -34,14 +35,6 @@ Public Class RefundRequestApprovalTests
         Dim stranger As New Browser
         stranger.Open(Page)
         Assert.StartsWith("/Login.aspx?ReturnUrl=", stranger.Location)
-    End Sub
-
-    <Fact>
-    Public Sub OpenPage_CarriesTheHospitalsAutoApproveFlag()
-        Dim flagged As New Scenario("Y")
-        Dim b = New Browser().SignIn(flagged.User(Scenario.AllRights), flagged.Hospital)
-        b.Open(Page)
-        Assert.Equal("Y", b.Fields()("hfAutoApprove"))
     End Sub
 
     <Fact>

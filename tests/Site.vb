@@ -118,7 +118,7 @@ End Class
 Public Class Scenario
     Public ReadOnly Hospital As String = "T" & NextId()
 
-    Public Sub New(Optional ByVal autoApprove As String = "N")
+    Public Sub New(ByVal autoApprove As String)
         Db.Table("INSERT INTO HOSPITAL (MH_CODE, MH_DECIMAL) VALUES (@p0, 2)", Hospital)
         Db.Table("INSERT INTO HOSPITALSETTINGS (MH_CODE, MHC_REFUNDAUTOAPPROVE, MHC_PTPREFIX, MHC_PTNOLENGTH) VALUES (@p0, @p1, 'TP', 10)", Hospital, autoApprove)
     End Sub

@@ -10,7 +10,7 @@ Namespace Cylaza.Mediware.CAS.SqlDataLayer
     ''' </summary>
     Public Class DataAccess
 
-        Public Shared Function GetConnection() As NpgsqlConnection
+        Private Shared Function GetConnection() As NpgsqlConnection
             Dim conn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("ConnectionString").ConnectionString)
             conn.Open()
             Return conn
