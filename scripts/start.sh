@@ -11,7 +11,7 @@ DB=refundapproval
 mkdir -p "$RUN"
 
 packages="mono-runtime mono-fastcgi-server4 libmono-system-web4.0-cil libmono-system-web-extensions4.0-cil
-  libmono-system-data4.0-cil nginx postgresql-15 libjs-jquery libjs-jquery-ui libjs-jquery-ui-theme-base"
+  libmono-system-data4.0-cil nginx postgresql-15 curl libjs-jquery libjs-jquery-ui libjs-jquery-ui-theme-base"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     apt-get update -q
