@@ -1,7 +1,3 @@
-Imports System.Configuration
-Imports System.Data
-Imports Npgsql
-
 Namespace Cylaza.Mediware.CAS.SqlDataLayer
 
     ''' <summary>
