@@ -416,7 +416,7 @@ Public Partial Class Collection_RefundRequestApproval
                 ConditionStr = ConditionStr + " RFD_DATE between TO_DATE('" + StartDate.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) + "', 'dd/MM/yyyy') AND " & _
                                            "TO_DATE('" + EndDate.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) + " 23:59:59', 'dd/MM/yyyy hh24:mi:ss') AND "
             End If
-            ConditionStr = ConditionStr + " upper(REFUNDREQMAST.US_CODE) LIKE '%" & Session("UserCode").ToUpper().Replace("'", "''") & "%'  "
+            ConditionStr = ConditionStr + " upper(REFUNDREQMAST.US_CODE) = '" & Session("UserCode").ToUpper().Replace("'", "''") & "'  "
             ConditionStr = ConditionStr.Trim
             If Right(ConditionStr.ToUpper, 4) = " AND" Then
                 ConditionStr = ConditionStr.Substring(0, ConditionStr.Length - 4)

@@ -148,6 +148,8 @@ Public Class RefundRequestApprovalTests
         Dim mineApproved = S.Request(patient, user, "BIL", DateTime.Today.AddHours(10), approved:="Y")
         Dim mineCancelled = S.Request(patient, user, "ADV", DateTime.Today.AddHours(11), cancelled:="Y")
         S.Request(patient, other, "OPR", DateTime.Today.AddHours(12))
+        Db.Table("INSERT INTO USERS VALUES (@p0, @p0)", user & "X")
+        S.Request(patient, user & "X", "OPR", DateTime.Today.AddHours(13))
         Dim b = SignedIn(user, Page & "?Cancel=S")
         Assert.DoesNotContain("id=""tdApprCap""", b.Html)
         b.Search()
