@@ -216,7 +216,11 @@ Public Partial Class Collection_RefundRequestApproval
 #Region "grRefundRequisition Page Change"
     Protected Sub grRefundRequisition_PageIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles grRefundRequisition.PageIndexChanging
         grRefundRequisition.PageIndex = e.NewPageIndex
-        GetRefundApprovalProcedures()
+        If Request.QueryString("Cancel") = "S" Then
+            GetRefundToBeCancelProcedures()
+        Else
+            GetRefundApprovalProcedures()
+        End If
         grRefundRequisition.DataBind()
     End Sub
 #End Region
