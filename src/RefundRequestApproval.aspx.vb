@@ -326,6 +326,7 @@ Public Partial Class Collection_RefundRequestApproval
             End If
         Catch ex As Exception
             _GenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " + ex.Message + " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Error','Refund request cannot be saved')")
         End Try
     End Sub
 
