@@ -20,7 +20,7 @@ Public Partial Class Collection_RefundRequestApproval
 #Region "Property Declaration"
     Dim _GenFun As New GenFunction
     Private mhcode As String = ""
-    Dim RhtsToCaNCEL As String
+    Dim RhtsToCancel As String
 #End Region
 
     Private _menuBll As New MenuBLL
@@ -29,8 +29,8 @@ Public Partial Class Collection_RefundRequestApproval
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Const functionName As String = "Page_Load"
         Dim Hospital As New HospitalDto
-        Dim SPDOB As New HospitalBLL
-        Dim Spcrit As New Criteria
+        Dim HospitalObj As New HospitalBLL
+        Dim HospitalCrit As New Criteria
         Try
             _GenFun.CheckSession()
             If Not IsPostBack Then
@@ -44,20 +44,20 @@ Public Partial Class Collection_RefundRequestApproval
                         Return
                     End If
                 End If
-                Dim DtCurrentDate As New DataTable
-                Dim refdsr As New RefundRequestBLL
-                Hospital = SPDOB.Retrieve(Spcrit)(0)
+                Dim DtAutoApprove As New DataTable
+                Dim refundRequestBAL As New RefundRequestBLL
+                Hospital = HospitalObj.Retrieve(HospitalCrit)(0)
                 If Hospital.HospitalDecimal <> "" Then
                     decimalCount = Convert.ToDecimal(Hospital.HospitalDecimal)
                 Else
                     decimalCount = 2
                 End If
                 hidDecimalCount.Value = decimalCount
-                DtCurrentDate = refdsr.GetAssameBillType(Session("HoCode"))
-                If Not DtCurrentDate.Rows.Count > 0 Then
+                DtAutoApprove = refundRequestBAL.GetAssameBillType(Session("HoCode"))
+                If Not DtAutoApprove.Rows.Count > 0 Then
 
                 Else
-                    Me.hfAutoApprove.Value = DtCurrentDate.Rows(0).Item("MHC_REFUNDAUTOAPPROVE").ToString()
+                    Me.hfAutoApprove.Value = DtAutoApprove.Rows(0).Item("MHC_REFUNDAUTOAPPROVE").ToString()
                 End If
                 Dim _userMenuBll As New MenuBLL
                 Dim _dt As New DataTable
@@ -336,7 +336,7 @@ Public Partial Class Collection_RefundRequestApproval
     Public decimalCount As Decimal
     Protected Sub grRefundRequisition_RowDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles grRefundRequisition.RowDataBound
         Dim _dv As DataTable
-        Dim refundamt As String
+        Dim billAmt As String
         Dim cl_print_set = 0
         Try
             _dv = _menuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CL", "S", "")
@@ -355,10 +355,10 @@ Public Partial Class Collection_RefundRequestApproval
 
             If e.Row.RowType = DataControlRowType.DataRow Then
 
-                refundamt = e.Row.Cells(9).Text
-                e.Row.Cells(9).Text = FormatNumber(Val(refundamt), hidDecimalCount.Value)
-                Dim AuthAmt As String = e.Row.Cells(10).Text
-                e.Row.Cells(10).Text = FormatNumber(Val(AuthAmt), hidDecimalCount.Value)
+                billAmt = e.Row.Cells(9).Text
+                e.Row.Cells(9).Text = FormatNumber(Val(billAmt), hidDecimalCount.Value)
+                Dim refundAmt As String = e.Row.Cells(10).Text
+                e.Row.Cells(10).Text = FormatNumber(Val(refundAmt), hidDecimalCount.Value)
 
                 Dim TransType As String = e.Row.Cells(6).Text
                 Dim Paymode As String = e.Row.Cells(12).Text
