@@ -188,7 +188,7 @@ Public Partial Class Collection_RefundRequestApproval
         If addScriptTag = True Then
             Script = "$(document).ready(function() {   " + Script + "});"
         End If
-        ScriptManager.RegisterClientScriptBlock(CType(Me, Page), Me.GetType, DateTime.Now.ToString("yyyyMMddHHmmss") + CType(Rnd(1500), String), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType, DateTime.Now.ToString("yyyyMMddHHmmss") + CType(Rnd(1500), String), Script, True)
     End Sub
 
 #End Region
@@ -515,7 +515,7 @@ Public Partial Class Collection_RefundRequestApproval
                 sScript = sScript + "$('#divMessage').delay(6000).fadeOut('slow');"
             End If
         End If
-        ScriptManager.RegisterClientScriptBlock(CType(Me, Page), Me.GetType, DateTime.Now.ToString("yyyyMMddHHmmss") + CType(Rnd(500), String), sScript, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType, DateTime.Now.ToString("yyyyMMddHHmmss") + CType(Rnd(500), String), sScript, True)
 
     End Sub
 

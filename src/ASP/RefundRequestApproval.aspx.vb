@@ -188,7 +188,7 @@ Namespace ASP
             ' UpdatePanel1, that post is asynchronous and refreshes the whole panel, grid
             ' included.
             ctrl.AutoPostBack = True
-            ctrl.TabIndex = CShort(6)
+            ctrl.TabIndex = 6
             Return ctrl
         End Function
 
